@@ -29,6 +29,16 @@ Public Class Form1
 
         txt_Hread.Text = My.Settings.theHead
         txt_rump.Text = My.Settings.theRump
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ' Mono never raises SerialPort.DataReceived, so a timer hands the received bytes on.
+            Dim receiveTimer As New Timer(components) With {.Interval = 50, .Enabled = True}
+            AddHandler receiveTimer.Tick, Sub()
+                                              If SerialPort1.IsOpen AndAlso SerialPort1.BytesToRead > 0 Then SerialPort1_DataReceived(SerialPort1, Nothing)
+                                          End Sub
+            ' Mono lays out an empty ToolStripTextBox 0 pixels wide.
+            txt_Hread.TextBox.MinimumSize = New Size(100, 0)
+            txt_rump.TextBox.MinimumSize = New Size(100, 0)
+        End If
     End Sub
 
     Private Sub RText_OutputText_TextChanged(sender As Object, e As EventArgs) Handles RichTextBox1.TextChanged, RichTextBox2.TextChanged

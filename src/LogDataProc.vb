@@ -10,7 +10,7 @@ Public Class StreamWriternode
     ''' False.
     ''' </summary>
     Public Sub New(ByVal filepath As String)
-        sw = New IO.StreamWriter(filepath, True, Text.Encoding.UTF8)
+        sw = New IO.StreamWriter(filepath, True, System.Text.Encoding.UTF8)
     End Sub
 
     ''' <summary>
@@ -41,7 +41,7 @@ Public Class StreamWriternode
         If sw IsNot Nothing Then
             sw.Close()
         End If
-        sw = New IO.StreamWriter(filepath, True, Text.Encoding.UTF8)
+        sw = New IO.StreamWriter(filepath, True, System.Text.Encoding.UTF8)
     End Sub
 
 End Class
@@ -98,7 +98,7 @@ Public Class RuningLog
                 '将数据添加到日志内容里
                 If Not IsNothing(config.strdata) AndAlso config.strdata.Length > 0 Then
                     ' Bytes above 0x7F decode as "?" in ASCII.
-                    config.logstr += Text.Encoding.ASCII.GetString(config.strdata)
+                    config.logstr += System.Text.Encoding.ASCII.GetString(config.strdata)
                 End If
                 Dim str = config.logstr + vbCrLf
                 runstate.SelectionStart = txt
@@ -448,7 +448,7 @@ Public Class SharedFunction
 
     ''' <summary>
     ''' An already open port returns False with its settings unchanged. Open failures, such as a
-    ''' busy or missing port, throw to the caller.
+    ''' busy or missing port, also return False.
     ''' </summary>
     Public Shared Function OpenSerial(ByVal m_Serial As IO.Ports.SerialPort, ByVal portName As String, ByVal baudRate As Integer) As Boolean
         If IsNothing(m_Serial) Then Return False
@@ -457,7 +457,11 @@ Public Class SharedFunction
         End If
         m_Serial.PortName = portName
         m_Serial.BaudRate = baudRate
-        m_Serial.Open()
+        Try
+            m_Serial.Open()
+        Catch ex As Exception
+            Return False
+        End Try
         Return True
     End Function
 
