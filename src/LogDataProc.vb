@@ -251,6 +251,7 @@ Public Class DataProcessing
         ' data.
         Dim databuff(fs.Length - 1) As Byte
         fs.Read(databuff, 0, databuff.Length)
+        fs.Close()
         Dim md5buff() As Byte = System.Security.Cryptography.MD5.Create.ComputeHash(databuff)
         Return md5buff
     End Function
@@ -262,6 +263,7 @@ Public Class DataProcessing
         fs = New IO.FileStream(filepath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
         Dim databuff(fs.Length - 1) As Byte
         fs.Read(databuff, 0, databuff.Length)
+        fs.Close()
         Dim md5buff() As Byte = System.Security.Cryptography.MD5.Create.ComputeHash(databuff)
         Dim sb As New System.Text.StringBuilder
         '将获取到的MD5码转换成十六进制的数值，该格式一般用来存储于数据库中
@@ -337,9 +339,10 @@ Public Class DataProcessing
     End Function
 
     ''' <summary>
-    ''' Pumps messages every 3 ms until more than TimeOut milliseconds have elapsed.
+    ''' Clears isReply, then pumps messages every 3 ms until a handler sets it True or more than
+    ''' TimeOut milliseconds have elapsed.
     ''' </summary>
-    Public Shared Sub WaitReply(ByVal isReply As Boolean, ByVal TimeOut As Integer)
+    Public Shared Sub WaitReply(ByRef isReply As Boolean, ByVal TimeOut As Integer)
         Dim StartTime = My.Computer.Clock.TickCount, WasTime As Integer
         isReply = False
         While isReply = False AndAlso WasTime <= TimeOut

@@ -112,6 +112,10 @@ Public Class FormTests
         form.ToolStripButton1.PerformClick()
         Assert.False(form.SerialPort1.IsOpen)
         Assert.True(form.ToolStripComboBox1.Enabled AndAlso form.ToolStripComboBox2.Enabled)
+        form.ToolStripComboBox2.SelectedIndex = form.ToolStripComboBox2.Items.IndexOf("512000") + 1
+        Assert.Equal("921600", form.ToolStripComboBox2.Text)
+        form.ToolStripButton1.PerformClick()
+        Assert.Equal(921600, form.SerialPort1.BaudRate)
     End Sub
 
     <Fact>

@@ -56,9 +56,11 @@ Public Class HelperTests
         IO.File.WriteAllText(file, "abc")
         Assert.Equal("900150983cd24fb0d6963f7d28e17f72", DataProcessing.GetMd5String(file))
         Assert.Equal("900150983CD24FB0D6963F7D28E17F72", DataProcessing.GetStringMd5("abc"))
+        ' Each hash lets go of the file, so it can be written again.
+        IO.File.WriteAllText(file, "abc")
         Assert.Equal("90-01-50-98-3C-D2-4F-B0-D6-96-3F-7D-28-E1-7F-72", BitConverter.ToString(DataProcessing.GetMd5(file)))
-        Dim empty = Path.GetTempFileName()
-        Assert.Equal("d41d8cd98f00b204e9800998ecf8427e", DataProcessing.GetMd5String(empty))
+        IO.File.WriteAllText(file, "")
+        Assert.Equal("d41d8cd98f00b204e9800998ecf8427e", DataProcessing.GetMd5String(file))
     End Sub
 
     Private Enum Parity
