@@ -38,7 +38,7 @@ Partial Class Form1
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.ToolStripButton2 = New System.Windows.Forms.ToolStripButton()
-        Me.txt_Hread = New System.Windows.Forms.ToolStripTextBox()
+        Me.txt_Head = New System.Windows.Forms.ToolStripTextBox()
         Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel()
         Me.txt_rump = New System.Windows.Forms.ToolStripTextBox()
         Me.ToolStripButton3 = New System.Windows.Forms.ToolStripButton()
@@ -62,7 +62,7 @@ Partial Class Form1
         '
         'ToolStrip1
         '
-        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripSeparator6, Me.ToolStripButton6, Me.ToolStripButton4, Me.ToolStripSeparator3, Me.ToolStripSeparator4, Me.ToolStripButton7, Me.ToolStripComboBox1, Me.ToolStripButton8, Me.ToolStripComboBox2, Me.ToolStripButton1, Me.ToolStripSeparator2, Me.ToolStripSeparator1, Me.ToolStripButton2, Me.txt_Hread, Me.ToolStripLabel1, Me.txt_rump, Me.ToolStripButton3, Me.ToolStripSeparator5, Me.ToolStripSeparator7, Me.ToolStripButton9, Me.ToolStripSeparator8, Me.ToolStripButton5})
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripSeparator6, Me.ToolStripButton6, Me.ToolStripButton4, Me.ToolStripSeparator3, Me.ToolStripSeparator4, Me.ToolStripButton7, Me.ToolStripComboBox1, Me.ToolStripButton8, Me.ToolStripComboBox2, Me.ToolStripButton1, Me.ToolStripSeparator2, Me.ToolStripSeparator1, Me.ToolStripButton2, Me.txt_Head, Me.ToolStripLabel1, Me.txt_rump, Me.ToolStripButton3, Me.ToolStripSeparator5, Me.ToolStripSeparator7, Me.ToolStripButton9, Me.ToolStripSeparator8, Me.ToolStripButton5})
         Me.ToolStrip1.Location = New System.Drawing.Point(0, 0)
         Me.ToolStrip1.Name = "ToolStrip1"
         Me.ToolStrip1.Size = New System.Drawing.Size(1293, 25)
@@ -161,11 +161,11 @@ Partial Class Form1
         Me.ToolStripButton2.Size = New System.Drawing.Size(55, 22)
         Me.ToolStripButton2.Text = "Head："
         '
-        'txt_Hread
+        'txt_Head
         '
-        Me.txt_Hread.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
-        Me.txt_Hread.Name = "txt_Hread"
-        Me.txt_Hread.Size = New System.Drawing.Size(100, 25)
+        Me.txt_Head.Font = New System.Drawing.Font("Microsoft YaHei UI", 9.0!)
+        Me.txt_Head.Name = "txt_Head"
+        Me.txt_Head.Size = New System.Drawing.Size(100, 25)
         '
         'ToolStripLabel1
         '
@@ -292,7 +292,7 @@ Partial Class Form1
     Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
     Friend WithEvents ToolStripButton2 As ToolStripButton
-    Friend WithEvents txt_Hread As ToolStripTextBox
+    Friend WithEvents txt_Head As ToolStripTextBox
     Friend WithEvents ToolStripLabel1 As ToolStripLabel
     Friend WithEvents txt_rump As ToolStripTextBox
     Friend WithEvents ToolStripButton3 As ToolStripButton

@@ -11,7 +11,7 @@ Public Class Form1
 
     Public recvBufferliindex As Integer = 0
 
-    Public t_Hread As String
+    Public t_Head As String
     Public t_rump As String
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -27,7 +27,7 @@ Public Class Form1
         ToolStripComboBox1.Text = My.Settings.PortName
         ToolStripComboBox2.Text = My.Settings.BaudRate.ToString()
 
-        txt_Hread.Text = My.Settings.theHead
+        txt_Head.Text = My.Settings.theHead
         txt_rump.Text = My.Settings.theRump
         If Type.GetType("Mono.Runtime") IsNot Nothing Then
             ' Mono never raises SerialPort.DataReceived, so a timer hands the received bytes on.
@@ -36,7 +36,7 @@ Public Class Form1
                                               If SerialPort1.IsOpen AndAlso SerialPort1.BytesToRead > 0 Then SerialPort1_DataReceived(SerialPort1, Nothing)
                                           End Sub
             ' Mono lays out an empty ToolStripTextBox 0 pixels wide.
-            txt_Hread.TextBox.MinimumSize = New Size(100, 0)
+            txt_Head.TextBox.MinimumSize = New Size(100, 0)
             txt_rump.TextBox.MinimumSize = New Size(100, 0)
         End If
     End Sub
@@ -181,14 +181,14 @@ Public Class Form1
     Private Sub FilterRecvData(readstr As String, RuningLognode As RuningLogConfig)
         ' Empty head or rump means that side is not checked. With both set, a line must start with
         ' the head and end with the rump.
-        If Not String.IsNullOrEmpty(t_Hread) AndAlso readstr.StartsWith(t_Hread) = False Then
+        If Not String.IsNullOrEmpty(t_Head) AndAlso readstr.StartsWith(t_Head) = False Then
             Return
         End If
         If Not String.IsNullOrEmpty(t_rump) AndAlso readstr.EndsWith(t_rump) = False Then
             Return
         End If
         ' With no head and no rump, nothing goes to the right pane.
-        If String.IsNullOrEmpty(t_rump) AndAlso String.IsNullOrEmpty(t_Hread) Then
+        If String.IsNullOrEmpty(t_rump) AndAlso String.IsNullOrEmpty(t_Head) Then
             Return
         End If
         RuningLog.OutputLogsToTheControl(RichTextBox2, RuningLognode, 1)
@@ -202,11 +202,11 @@ Public Class Form1
         ' edits take effect after switching it off and on again.
         If ToolStripButton3.Text.Equals("设置过滤") Then
             ToolStripButton3.Text = "取消过滤"
-            t_Hread = txt_Hread.Text
+            t_Head = txt_Head.Text
             t_rump = txt_rump.Text
         Else
             ToolStripButton3.Text = "设置过滤"
-            t_Hread = ""
+            t_Head = ""
             t_rump = ""
         End If
     End Sub
@@ -277,7 +277,7 @@ Public Class Form1
     Private Sub Form1_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         My.Settings.thewidth = Me.Width
         My.Settings.theheight = Me.Height
-        My.Settings.theHead = txt_Hread.Text
+        My.Settings.theHead = txt_Head.Text
         My.Settings.theRump = txt_rump.Text
 
         My.Settings.SplitterDistance = SplitContainer1.SplitterDistance

@@ -72,7 +72,7 @@ Public Class FormTests
         Assert.Equal(Application.ProductName & " " & Application.ProductVersion, form.Text)
         Assert.Equal({900, 700, 300}, {form.Width, form.Height, form.SplitContainer1.SplitterDistance})
         Assert.Equal({"COM7", "115200", "AB", "YZ"},
-                     {form.ToolStripComboBox1.Text, form.ToolStripComboBox2.Text, form.txt_Hread.Text, form.txt_rump.Text})
+                     {form.ToolStripComboBox1.Text, form.ToolStripComboBox2.Text, form.txt_Head.Text, form.txt_rump.Text})
     End Sub
 
     <Fact>
@@ -80,7 +80,7 @@ Public Class FormTests
         Start()
         form.Width = 1000 : form.Height = 800 : form.SplitContainer1.SplitterDistance = 400
         form.ToolStripComboBox1.Text = "COM9" : form.ToolStripComboBox2.Text = "4800"
-        form.txt_Hread.Text = "H1" : form.txt_rump.Text = "R1"
+        form.txt_Head.Text = "H1" : form.txt_rump.Text = "R1"
         form.ToolStripButton4.PerformClick()
         Dim writer = form.filedic("1")
         form.Close()
@@ -142,7 +142,7 @@ Public Class FormTests
     Public Sub FilterCopiesMatchingLinesUntilCancelled()
         Start()
         OpenPort()
-        form.txt_Hread.Text = "AB" : form.txt_rump.Text = ""
+        form.txt_Head.Text = "AB" : form.txt_rump.Text = ""
         form.ToolStripButton3.PerformClick()
         Send("AB1" & vbCrLf & "xAB" & vbCrLf & "AB2" & vbCrLf)
         Assert.Equal({"RX:AB1", "RX:AB2"}, Entries(form.RichTextBox2))
@@ -159,7 +159,7 @@ Public Class FormTests
         OpenPort()
         For Each c In {({"", "Z", "RX:AB1Z RX:x3Z"}), ({"AB", "Z", "RX:AB1Z"}), ({"", "", ""})}
             form.RichTextBox2.Clear()
-            form.txt_Hread.Text = c(0) : form.txt_rump.Text = c(1)
+            form.txt_Head.Text = c(0) : form.txt_rump.Text = c(1)
             form.ToolStripButton3.PerformClick()
             Send("AB1Z" & vbCrLf & "AB2" & vbCrLf & "x3Z" & vbCrLf)
             form.ToolStripButton3.PerformClick()
@@ -179,7 +179,7 @@ Public Class FormTests
         Next
         Start()
         OpenPort()
-        form.txt_Hread.Text = "AB" : form.txt_rump.Text = ""
+        form.txt_Head.Text = "AB" : form.txt_rump.Text = ""
         form.ToolStripButton3.PerformClick()
         form.ToolStripButton4.PerformClick()
         form.ToolStripButton9.PerformClick()
