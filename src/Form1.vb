@@ -148,8 +148,8 @@ Public Class Form1
                 Dim RuningLognode As RuningLogConfig
                 ' The text is split only on CR. Trimming each piece removes the LF of a CRLF
                 ' ending: "A\r\nB\r\n" gives "A" and "B".
-                Dim lienr = restr.Trim.Split(ControlChars.Cr)
-                For Each Str As String In lienr
+                Dim lines = restr.Trim.Split(ControlChars.Cr)
+                For Each Str As String In lines
                     Str = Str.Trim
                     If String.IsNullOrEmpty(Str) Then
                         Continue For

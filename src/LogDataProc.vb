@@ -17,8 +17,8 @@ Public Class StreamWriternode
     ''' Passing True does not reopen the file. Call SwitchFile before enabling again, since
     ''' WriteLine on a closed StreamWriter throws.
     ''' </summary>
-    Public Sub SetIsWriter(ByVal iswmriter As Boolean)
-        IsWriter = iswmriter
+    Public Sub SetIsWriter(ByVal value As Boolean)
+        IsWriter = value
         If IsWriter = False Then
             If sw IsNot Nothing Then
                 sw.Close()
@@ -404,13 +404,13 @@ Public Class DataProcessing
     End Function
 
     ''' <summary>
-    ''' ime is an hour offset added to the epoch-based result, so intTime 3600 with ime 8 gives
-    ''' 09:00 on the epoch day. The returned Date has Kind Unspecified.
+    ''' timeZone is an hour offset added to the epoch-based result, so intTime 3600 with timeZone 8
+    ''' gives 09:00 on the epoch day. The returned Date has Kind Unspecified.
     ''' </summary>
-    Public Shared Function FromUnixTime(ByVal intTime As Long, ByVal ime As Long) As Date
+    Public Shared Function FromUnixTime(ByVal intTime As Long, ByVal timeZone As Long) As Date
         Dim uTime As Date = Date.Parse("1970-1-1 0:0:0")
         uTime = uTime.AddSeconds(intTime)
-        uTime = uTime.AddHours(ime)
+        uTime = uTime.AddHours(timeZone)
         Return uTime
     End Function
 
@@ -609,24 +609,24 @@ Public Class SharedFunction
     End Function
 
 
-    Public Delegate Sub delSetFromUI(ByVal control As Control, ByVal mText As String, ByVal textcolor As Color, ByVal cbolor As Color)
+    Public Delegate Sub delSetFromUI(ByVal control As Control, ByVal mText As String, ByVal textcolor As Color, ByVal backcolor As Color)
     ''' <summary>
     ''' 将数据更新到UI
     ''' </summary>
     ''' <param name="mText">文本数据</param>
     ''' <param name="textcolor">文本颜色</param>
-    ''' <param name="cbolor">背景颜色</param>
-    Public Shared Sub SetFromUI(ByVal control As Control, ByVal mText As String, ByVal textcolor As Color, ByVal cbolor As Color)
+    ''' <param name="backcolor">背景颜色</param>
+    Public Shared Sub SetFromUI(ByVal control As Control, ByVal mText As String, ByVal textcolor As Color, ByVal backcolor As Color)
         ' Invoke is synchronous, so the calling thread waits until the UI thread runs this. A UI
         ' thread that is blocked without pumping messages would stall it.
         If IsNothing(control) Then Return
         If control.InvokeRequired Then
             Dim d As New delSetFromUI(AddressOf SetFromUI)
-            control.Invoke(d, New Object() {control, mText, textcolor, cbolor})
+            control.Invoke(d, New Object() {control, mText, textcolor, backcolor})
         Else
             control.Text = mText
             control.ForeColor = textcolor
-            control.BackColor = cbolor
+            control.BackColor = backcolor
         End If
     End Sub
 
