@@ -25,7 +25,7 @@ Public Class Form1
         Me.Height = My.Settings.theheight
         SplitContainer1.SplitterDistance = My.Settings.SplitterDistance
         ToolStripComboBox1.Text = My.Settings.PortName
-        ToolStripComboBox2.Text = My.Settings.BaudRate.ToString()
+        ToolStripComboBox2.Text = My.Settings.BaudRate
 
         txt_Head.Text = My.Settings.theHead
         txt_rump.Text = My.Settings.theRump
@@ -139,8 +139,7 @@ Public Class Form1
                 End If
             Loop While sp.BytesToRead > 0
             If recvBufferli.Count > 0 Then
-                Dim newc(recvBufferli.Count - 1) As Byte
-                Array.Copy(recvBufferli.ToArray, 0, newc, 0, newc.Length)
+                Dim newc = recvBufferli.ToArray
                 recvBufferli.Clear()
 
                 ' ASCII decoding turns bytes above 127 into '?'.

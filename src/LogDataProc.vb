@@ -170,8 +170,7 @@ Public Class DataProcessing
     ''' </summary>
     Public Shared Function GetPortToBytes(ByVal port As String)
         Dim num As Integer = CInt(port)
-        Dim H As Byte() = IntToByteLB(num)
-        Return H
+        Return IntToByteLB(num)
     End Function
 
     Public Shared Function GetBytesFromStr(ByVal str As String) As Byte()
@@ -252,8 +251,7 @@ Public Class DataProcessing
         Dim databuff(fs.Length - 1) As Byte
         fs.Read(databuff, 0, databuff.Length)
         fs.Close()
-        Dim md5buff() As Byte = System.Security.Cryptography.MD5.Create.ComputeHash(databuff)
-        Return md5buff
+        Return System.Security.Cryptography.MD5.Create.ComputeHash(databuff)
     End Function
 
 
@@ -524,8 +522,7 @@ Public Class SharedFunction
         '3.每两个字符转换转换为一个byte数据类型
         Dim temp As Byte() = Enumerable.Range(0, hexstr.Length).Where(Function(x) x Mod 2 = 0).[Select](Function(x) Convert.ToByte(hexstr.Substring(x, 2), 16)).ToArray()
         '4.填充空格，再返回字符串
-        Dim result As String = ByteToHexString(temp)
-        Return result
+        Return ByteToHexString(temp)
     End Function
 
     '将一个字符串转换为十六进制形式
@@ -541,8 +538,7 @@ Public Class SharedFunction
             hexstr = hexstr.Insert(hexstr.Length - 1, "0")
         End If
         '3.每两个字符转换转换为一个byte数据类型
-        Dim temp As Byte() = Enumerable.Range(0, hexstr.Length).Where(Function(x) x Mod 2 = 0).[Select](Function(x) Convert.ToByte(hexstr.Substring(x, 2), 16)).ToArray()
-        Return temp
+        Return Enumerable.Range(0, hexstr.Length).Where(Function(x) x Mod 2 = 0).[Select](Function(x) Convert.ToByte(hexstr.Substring(x, 2), 16)).ToArray()
     End Function
 
     '将一个uint16数转换为byte形式
